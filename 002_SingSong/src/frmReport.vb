@@ -1,0 +1,16 @@
+''' <summary>
+''' Viewer form. crReport has no ReportSource until a caller assigns one.
+''' </summary>
+Public Class frmReport
+
+    Public Sub New()
+        MyBase.New()
+
+        'This call is required by the Windows Form Designer.
+        InitializeComponent()
+
+        'Add any initialization after the InitializeComponent() call
+
+    End Sub
+
+End Class
