@@ -14,6 +14,11 @@ Public Class frmMain
         dlgAbout.ShowDialog()
     End Sub
 
+    Private Sub mnuExit_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuExit.Click
+        ' Closing the main form ends the program.
+        Me.Close()
+    End Sub
+
     Private Sub mnuByDate_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuByDate.Click
         Dim dlgSearch As New SingSong.frmSearch
 
