@@ -9,11 +9,10 @@ dpkg -s $packages >/dev/null 2>&1 || { apt-get update && apt-get install -y $pac
 
 dotnet build Enterprise.slnx
 
-runner=${NUGET_PACKAGES:-$HOME/.nuget/packages}/xunit.runner.console/2.9.3/tools/net48/xunit.console.exe
 log=$(mktemp)
 status=0
 for tests in */tests/bin/Debug/net48/*.Tests.dll; do
-  (cd "$(dirname "$tests")" && xvfb-run -a mono "$runner" "$(basename "$tests")" -noappdomain -parallel none) 2>&1 | tee -a "$log" || status=1
+  (cd "$(dirname "$tests")" && xvfb-run -a mono xunit.console.exe "$(basename "$tests")" -noappdomain -parallel none) 2>&1 | tee -a "$log" || status=1
 done
 awk -F'[:,]' '/Total: /{ total += $2; failed += $4 + $6 } END { print total - failed " passed, " failed " failed" }' "$log"
 rm -f "$log"
