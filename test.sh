@@ -4,16 +4,22 @@
 set -euo pipefail
 cd "$(dirname "$0")"
 export DEBIAN_FRONTEND=noninteractive MONO_IOMAP=all
-packages="mono-complete xvfb xauth"
+packages="mono-complete xvfb xauth cups printer-driver-cups-pdf"
 dpkg -s $packages >/dev/null 2>&1 || { apt-get update && apt-get install -y $packages; }
 
 dotnet build Enterprise.slnx
+bash 004_vbPrintTest/printer.sh
 
 log=$(mktemp)
 status=0
+run() { # run TESTS.dll [runner options]: one test assembly, in its own folder
+  (cd "$(dirname "$1")" && xvfb-run -a mono xunit.console.exe "$(basename "$1")" -noappdomain -parallel none "${@:2}") 2>&1 | tee -a "$log" || status=1
+}
 for tests in */tests/bin/Debug/net48/*.Tests.dll; do
-  (cd "$(dirname "$tests")" && xvfb-run -a mono xunit.console.exe "$(basename "$tests")" -noappdomain -parallel none) 2>&1 | tee -a "$log" || status=1
+  run "$tests" -notrait Printer=None
 done
+# The tests of a machine with no printer: CUPS out of reach.
+CUPS_SERVER=/nonexistent run 004_vbPrintTest/tests/bin/Debug/net48/vbPrintTest.Tests.dll -trait Printer=None
 awk -F'[:,]' '/Total: /{ total += $2; failed += $4 + $6 } END { print total - failed " passed, " failed " failed" }' "$log"
 rm -f "$log"
 exit $status

@@ -54,9 +54,9 @@ Public Class PrintForm
 		_PDoc = New PrintDocument
 		_PDoc.DocumentName = "printTest (VB.NET) -- Northwind Contact List"
 
-		' This is the name PrinterSettings reports when no default printer exists. Both
-		' buttons are disabled because both need a printer.
-		If _PDoc.PrinterSettings.PrinterName = "<no default printer>" Then
+		' This is the name PrinterSettings reports on Windows when no default printer exists;
+		' Mono leaves the name empty. Both buttons are disabled because both need a printer.
+		If _PDoc.PrinterSettings.PrinterName = "<no default printer>" Or _PDoc.PrinterSettings.PrinterName = "" Then
 			' no installed printers?
 			StatusLabel.Text = "At least one (1) printer must be installed to continue."
 			PrintButton.Enabled = False
@@ -134,8 +134,9 @@ Public Class PrintForm
 		topMargin = ev.MarginBounds.Top - MI.Top
 		yMax = ev.MarginBounds.Bottom
 		xMargin = rightMarginX - startX
-		fontHeight = _headerFont.GetHeight(ev.Graphics)
-		Dim headerHeight As Single = _bodyFont.GetHeight(ev.Graphics)
+		' Line heights in page units, measured: Mono's Font.GetHeight(Graphics) leaves out PageScale.
+		fontHeight = ev.Graphics.MeasureString(printTitle, _headerFont).Height
+		Dim headerHeight As Single = ev.Graphics.MeasureString(printTitle, _bodyFont).Height
 
 		yMargin = yMax - topMargin
 
@@ -211,7 +212,8 @@ Public Class PrintForm
 		Dim sf As New StringFormat
 		sf.Alignment = StringAlignment.Center
 		sf.LineAlignment = StringAlignment.Center
-		g.DrawString(t, f, b, rect, sf)
+		' Centred on the rectangle's middle: Mono draws nothing for a layout rectangle under PageScale.
+		g.DrawString(t, f, b, New PointF(rect.X + rect.Width / 2, rect.Y + rect.Height / 2), sf)
 	End Sub
 
 	Private Sub dumpRectF(ByVal rect As RectangleF)
