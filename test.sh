@@ -4,10 +4,11 @@
 set -euo pipefail
 cd "$(dirname "$0")"
 export DEBIAN_FRONTEND=noninteractive MONO_IOMAP=all
-packages="mono-complete xvfb xauth cups printer-driver-cups-pdf"
+packages="mono-complete xvfb xauth curl mono-fastcgi-server4 nginx-light cups printer-driver-cups-pdf"
 dpkg -s $packages >/dev/null 2>&1 || { apt-get update && apt-get install -y $packages; }
 
 dotnet build Enterprise.slnx
+bash 003_multithreaded/serve.sh
 bash 004_vbPrintTest/printer.sh
 
 log=$(mktemp)
