@@ -18,9 +18,10 @@ Public Class PrintFormTests
         End Using
     End Sub
 
-    ' Run by test.sh with CUPS out of reach (CUPS_SERVER names no server), so there is no default printer.
-    <Fact, Trait("Printer", "None")>
+    ' Run in a process of its own (test.sh), where CUPS is put out of reach before anything asks it.
+    <Fact, Trait("Process", "Own")>
     Public Sub WithoutADefaultPrinterBothButtonsAreOff()
+        Environment.SetEnvironmentVariable("CUPS_SERVER", "/nonexistent")
         Using form As New PrintForm
             form.Show()
             Assert.Equal("At least one (1) printer must be installed to continue.", form.StatusLabel.Text)
@@ -33,13 +34,14 @@ Public Class PrintFormTests
         Using form As New PrintForm
             form.Show()
             Dim previewed As Boolean = False
-            WhenShown(Of PrintPreviewDialog)(Sub(shown)
-                                                 previewed = True
-                                                 shown.Close()
-                                             End Sub)
+            Dim previews As Timer = WhenShown(Of PrintPreviewDialog)(Sub(shown)
+                                                                         previewed = True
+                                                                         shown.Close()
+                                                                     End Sub)
             WhenShown(Of Form)(Sub(pageSetup) pageSetup.CancelButton.PerformClick())
             form.PreviewButton.PerformClick()
             Application.DoEvents()
+            previews.Stop()
             Assert.False(previewed)
         End Using
     End Sub
