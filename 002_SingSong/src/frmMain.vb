@@ -30,6 +30,7 @@ Public Class frmMain
         dlgSearch.txtSearch.Visible = False
         dlgSearch.dtpDate.Visible = True
         dlgSearch.ShowDialog()
+        dlgSearch.Dispose()
     End Sub
 
     Private Sub mnuByInvoiceNumber_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuByInvoiceNumber.Click
@@ -40,6 +41,7 @@ Public Class frmMain
         dlgSearch.txtSearch.Visible = True
         dlgSearch.dtpDate.Visible = False
         dlgSearch.ShowDialog()
+        dlgSearch.Dispose()
     End Sub
 
     Private Sub mnuByName_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuByName.Click
@@ -51,6 +53,7 @@ Public Class frmMain
         dlgSearch.txtSearch.Visible = True
         dlgSearch.dtpDate.Visible = False
         dlgSearch.ShowDialog()
+        dlgSearch.Dispose()
     End Sub
 
     Private Sub lvInvoices_DoubleClick(ByVal sender As Object, ByVal e As System.EventArgs) Handles lvInvoices.DoubleClick
@@ -61,6 +64,7 @@ Public Class frmMain
         ' wherever the tool is started from.
         dlgReport.crReport.ReportSource = Application.StartupPath & "\report\Invoice.rpt"
         dlgReport.ShowDialog()
+        dlgReport.Dispose()
     End Sub
 
 End Class

@@ -36,9 +36,10 @@ Public Class frmSearch
                 Exit Sub
             End If
             Dim strConnection As String = myRegKey.GetValue("DBConnectionString")
-            If myRegKey Is Nothing Then
+            If strConnection Is Nothing Then
                 MessageBox.Show("Error... Some data are missing from the registry. Try to reinstall the application")
                 Application.Exit()
+                Exit Sub
             End If
             ' Only a value of 1 selects stored procedures. Any other value takes the OleDb path.
             If myRegKey.GetValue("IsSQLServer") = 1 Then
@@ -49,6 +50,7 @@ Public Class frmSearch
                 strConnection = strConnection.Replace("{1}", Application.StartupPath)
                 DoOleDbSearch(strConnection)
             End If
+            myRegKey.Close()
         Else
             MessageBox.Show("Please, specify the text you want to search...")
             txtSearch.Focus()
@@ -101,6 +103,8 @@ Public Class frmSearch
             End If
         Catch SQLExc As SqlException
             MessageBox.Show(SQLExc.Message)
+        Catch Exc As Exception
+            MessageBox.Show(Exc.Message)
         Finally
             If Not sqlRead Is Nothing AndAlso Not sqlRead.IsClosed Then sqlRead.Close()
             ' This covers a failure before the reader existed, when the connection was opened but

@@ -45,6 +45,8 @@ Public Class SearchTests
     Public Sub SearchByInvoiceNumberAppendsThatInvoice()
         Using main As New frmMain
             main.Show()
+            Assert.Equal("Failed to convert parameter value from a String to a Int32.",
+                         Search(main, main.mnuByInvoiceNumber, Sub(dialog) dialog.txtSearch.Text = "abc"))
             Assert.Null(Search(main, main.mnuByInvoiceNumber, Sub(dialog) dialog.txtSearch.Text = "1003"))
             Assert.Equal({"1003 | Celia Dunmore | " & New Date(2002, 4, 2).ToLongDateString()}, Rows(main))
         End Using

@@ -19,10 +19,18 @@ Public Class DefaultPage
 
 #End Region
 
+    ' Each load starts a run of its own: the threads of earlier runs stop writing the session.
+    ' One lock for every request, as each request has a Session.SyncRoot of its own.
+    Private Shared ReadOnly RunLock As New Object
+    Private ReadOnly ThisRun As New Object
+
     Private Sub Page_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         'Put user code to initialize the page here
-        Session("Finished") = False
-        Session("Results") = ""
+        SyncLock RunLock
+            Session("Finished") = False
+            Session("Results") = ""
+            Session("Run") = ThisRun
+        End SyncLock
     End Sub
     Protected WithEvents Button1 As System.Web.UI.WebControls.Button
     Protected WithEvents RequiredFieldValidator1 As System.Web.UI.WebControls.RequiredFieldValidator
@@ -55,8 +63,8 @@ Public Class DefaultPage
         Dim NumbersNodes As Xml.XmlNode = XMLDoc.CreateElement("PrimeNumbers")
         XMLDoc.AppendChild(NumbersNodes)
 
-        SyncLock Session.syncRoot
-            Session("Results") = XMLDoc.InnerXml
+        SyncLock RunLock
+            If Session("Run") Is ThisRun Then Session("Results") = XMLDoc.InnerXml
         End SyncLock
 
 
@@ -73,17 +81,19 @@ Public Class DefaultPage
                 CurrentNode.InnerText = i
                 XmlDoc.DocumentElement.AppendChild(CurrentNode)
                 If ShowPartial.Checked = True Then
-                    SyncLock Session.syncRoot
-                        Session("Results") = XMLDoc.InnerXml
+                    SyncLock RunLock
+                        If Session("Run") Is ThisRun Then Session("Results") = XMLDoc.InnerXml
                     End SyncLock
                 End If
             End If
 
         Next
 
-        SyncLock Session.syncRoot
-            Session("Results") = XMLDoc.InnerXml
-            Session("Finished") = True
+        SyncLock RunLock
+            If Session("Run") Is ThisRun Then
+                Session("Results") = XMLDoc.InnerXml
+                Session("Finished") = True
+            End If
         End SyncLock
     End Sub
 

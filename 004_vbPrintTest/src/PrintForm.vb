@@ -81,8 +81,10 @@ Public Class PrintForm
 		With pageSetupDlg
 			.Document = _PDoc
 			res = .ShowDialog()
+			.Dispose()
 			' Only Cancel stops the preview.
 			If res = DialogResult.Cancel Then
+				prevDlg.Dispose()
 				Return
 			End If
 		End With
@@ -91,6 +93,7 @@ Public Class PrintForm
 			.WindowState = FormWindowState.Maximized
 			.ShowInTaskbar = True
 			.ShowDialog()
+			.Dispose()
 		End With
 	End Sub
 
