@@ -90,15 +90,15 @@ Public Class frmSearch
             If sqlRead Is Nothing Or (Not sqlRead.Read) Then
                 MessageBox.Show("No records found.")
             Else
-                Dim IVItem As ListViewItem
+                Dim lvItem As ListViewItem
                 Do
-                    IVItem = New ListViewItem
-                    IVItem.Text = sqlRead.GetInt32(0).ToString
-                    IVItem.SubItems.Add(sqlRead.GetString(1))
-                    IVItem.SubItems.Add(sqlRead.GetDateTime(2).ToLongDateString)
+                    lvItem = New ListViewItem
+                    lvItem.Text = sqlRead.GetInt32(0).ToString
+                    lvItem.SubItems.Add(sqlRead.GetString(1))
+                    lvItem.SubItems.Add(sqlRead.GetDateTime(2).ToLongDateString)
                     ' Results are added to the list and never cleared, so repeated searches
                     ' accumulate rows.
-                    prevForm.lvInvoices.Items.Add(IVItem)
+                    prevForm.lvInvoices.Items.Add(lvItem)
                 Loop While sqlRead.Read
             End If
         Catch SQLExc As SqlException
@@ -154,13 +154,13 @@ Public Class frmSearch
             If oleRead Is Nothing Or (Not oleRead.Read) Then
                 MessageBox.Show("No records found.")
             Else
-                Dim IVItem As ListViewItem
+                Dim lvItem As ListViewItem
                 Do
-                    IVItem = New ListViewItem
-                    IVItem.Text = oleRead.GetInt32(0).ToString
-                    IVItem.SubItems.Add(oleRead.GetString(1))
-                    IVItem.SubItems.Add(oleRead.GetDateTime(2).ToLongDateString)
-                    prevForm.lvInvoices.Items.Add(IVItem)
+                    lvItem = New ListViewItem
+                    lvItem.Text = oleRead.GetInt32(0).ToString
+                    lvItem.SubItems.Add(oleRead.GetString(1))
+                    lvItem.SubItems.Add(oleRead.GetDateTime(2).ToLongDateString)
+                    prevForm.lvInvoices.Items.Add(lvItem)
                 Loop While oleRead.Read
             End If
         Catch OleExc As OleDbException
