@@ -118,9 +118,7 @@ Public Class CachedInvoice
     ''' Returning Nothing supplies no customized cache key.
     ''' </summary>
     Public Overridable Function GetCustomizedCacheKey(ByVal request As CrystalDecisions.Shared.RequestContext) As String Implements CrystalDecisions.ReportSource.ICachedReport.GetCustomizedCacheKey
-        Dim key As String
-        key = Nothing
-        Return key
+        Return Nothing
     End Function
 
 End Class
