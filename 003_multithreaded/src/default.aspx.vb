@@ -1,5 +1,5 @@
 Imports System.Threading
-imports system.xml
+Imports System.Xml
 
 Public Class DefaultPage
     Inherits System.Web.UI.Page
@@ -77,9 +77,9 @@ Public Class DefaultPage
             Next
 
             If IsPrimeNumber = True Then
-                Dim CurrentNode As Xml.XmlNode = XmlDoc.CreateElement("Number")
+                Dim CurrentNode As Xml.XmlNode = XMLDoc.CreateElement("Number")
                 CurrentNode.InnerText = i
-                XmlDoc.DocumentElement.AppendChild(CurrentNode)
+                XMLDoc.DocumentElement.AppendChild(CurrentNode)
                 If ShowPartial.Checked = True Then
                     SyncLock RunLock
                         If Session("Run") Is ThisRun Then Session("Results") = XMLDoc.InnerXml
