@@ -112,8 +112,8 @@ Public Class PrintForm
 		Dim nextField As Single
 		Dim rightMarginX As Single = 0
 		Dim nextLine() As String
-		Dim yMargin As Single = 0, xMargin As Single = 0
-		Dim p As Object
+		Dim printableHeight As Single = 0, printableWidth As Single = 0
+		Dim footerRect As RectangleF
 		Dim thdc As IntPtr
 		Dim MI As printTest.marginInfo
 
@@ -136,54 +136,53 @@ Public Class PrintForm
 		rightMarginX = ev.MarginBounds.Right    ' no margin loss on the right side of the page
 		topMargin = ev.MarginBounds.Top - MI.Top
 		yMax = ev.MarginBounds.Bottom
-		xMargin = rightMarginX - startX
+		printableWidth = rightMarginX - startX
 		' Line heights in page units, measured: Mono's Font.GetHeight(Graphics) leaves out PageScale.
 		fontHeight = ev.Graphics.MeasureString(printTitle, _headerFont).Height
-		Dim headerHeight As Single = ev.Graphics.MeasureString(printTitle, _bodyFont).Height
+		Dim lineHeight As Single = ev.Graphics.MeasureString(printTitle, _bodyFont).Height
 
-		yMargin = yMax - topMargin
+		printableHeight = yMax - topMargin
 
-		Dim printRect As New RectangleF(startX, topMargin, xMargin, fontHeight)
+		Dim printRect As New RectangleF(startX, topMargin, printableWidth, fontHeight)
 		' The height leaves room below for the title row and one body line.
-		Dim headerRect As New RectangleF(startX, printRect.Bottom, xMargin, yMargin - printRect.Height - headerHeight)
-		p = New RectangleF(startX, headerRect.Bottom, xMargin, (headerHeight * 2))
+		Dim bodyRect As New RectangleF(startX, printRect.Bottom, printableWidth, printableHeight - printRect.Height - lineHeight)
+		footerRect = New RectangleF(startX, bodyRect.Bottom, printableWidth, (lineHeight * 2))
 		centerText(ev.Graphics, printTitle, _headerFont, _defaultBrush, printRect)
 
-		Dim lineHeight As Single = headerHeight
 		' Convert.ToInt16 rounds to the nearest whole line. For example, height 900 and line
 		' height 15 give 60 - 1 = 59.
-		Dim lineCount As Short = Convert.ToInt16(headerRect.Height / lineHeight) - 1
+		Dim lineCount As Short = Convert.ToInt16(bodyRect.Height / lineHeight) - 1
 		Dim currentLine As Short = 2
 		nextField = 0
-		Dim test As String
+		Dim record As String
 
 		' A record takes five lines, the fifth being a blank spacer. The limit is tested only
 		' before a record starts.
 		Do Until currentLine + 1 >= lineCount
-			test = _Data.ReadLine()
-			If Not test Is Nothing Then
-				' Each line needs at least four comma-separated fields, or nextLine(3) throws
+			record = _Data.ReadLine()
+			If Not record Is Nothing Then
+				' Each record needs at least four comma-separated fields, or nextLine(3) throws
 				' IndexOutOfRangeException. A comma inside a field also splits it.
-				nextLine = test.Split(","c)
+				nextLine = record.Split(","c)
 				currentLine += 1
 
 				' last name, first name
-				nextField = getCurrentY(currentLine, headerRect.Top, lineHeight)
-				ev.Graphics.DrawString(nextLine(0), _bodyFont, _defaultBrush, headerRect.Left, nextField)
+				nextField = getCurrentY(currentLine, bodyRect.Top, lineHeight)
+				ev.Graphics.DrawString(nextLine(0), _bodyFont, _defaultBrush, bodyRect.Left, nextField)
 
 				currentLine += 1
-				nextField = getCurrentY(currentLine, headerRect.Top, lineHeight)
-				ev.Graphics.DrawString(nextLine(1), _bodyFont, _defaultBrush, headerRect.Left + 25, nextField)
+				nextField = getCurrentY(currentLine, bodyRect.Top, lineHeight)
+				ev.Graphics.DrawString(nextLine(1), _bodyFont, _defaultBrush, bodyRect.Left + 25, nextField)
 
 				' phone
 				currentLine += 1
-				nextField = getCurrentY(currentLine, headerRect.Top, lineHeight)
-				ev.Graphics.DrawString("Phone: " & nextLine(2), _bodyFont, _defaultBrush, headerRect.Left + 25, nextField)
+				nextField = getCurrentY(currentLine, bodyRect.Top, lineHeight)
+				ev.Graphics.DrawString("Phone: " & nextLine(2), _bodyFont, _defaultBrush, bodyRect.Left + 25, nextField)
 
 				' fax
 				currentLine += 1
-				nextField = getCurrentY(currentLine, headerRect.Top, lineHeight)
-				ev.Graphics.DrawString("Fax: " & nextLine(3), _bodyFont, _defaultBrush, headerRect.Left + 25, nextField)
+				nextField = getCurrentY(currentLine, bodyRect.Top, lineHeight)
+				ev.Graphics.DrawString("Fax: " & nextLine(3), _bodyFont, _defaultBrush, bodyRect.Left + 25, nextField)
 
 				' end of record
 				currentLine += 1
@@ -192,11 +191,11 @@ Public Class PrintForm
 			End If
 		Loop
 
-		Me.centerText(ev.Graphics, "Page " & _currentPage.ToString(), _bodyFont, _defaultBrush, p)
+		Me.centerText(ev.Graphics, "Page " & _currentPage.ToString(), _bodyFont, _defaultBrush, footerRect)
 
-		' A non-Nothing test asks for another page. If the file ends exactly as the page
+		' A non-Nothing record asks for another page. If the file ends exactly as the page
 		' fills, that page holds only the title and page number.
-		If test Is Nothing Then
+		If record Is Nothing Then
 			ev.HasMorePages = False
 		Else
 			ev.HasMorePages = True
